@@ -17,7 +17,7 @@ Namespace My
         
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()>  _
         Protected Overrides Sub OnCreateMainForm()
-            Me.MainForm = Global.ExifDate1._1.frmMain
+            Me.MainForm = Global.ExifDate1._2.frmMain
         End Sub
     End Class
 End Namespace

@@ -321,7 +321,7 @@ Public Class frmMain
         End If
 
         'レジストリから拡張子の取得
-        exifToolObj.setFileTypes(Registry.GetValue(Registry.CurrentUser.OpenSubKey(gREGKEY).ToString, _
+        exifToolObj.setFileTypes(Registry.GetValue(Registry.CurrentUser.CreateSubKey(gREGKEY).ToString, _
                                             "extension", New String() {"jpeg", "jpg", "DNG", "ARW"}))
 
         ' Element 0 is the program's own path, so the scan starts at 1.

@@ -1,0 +1,5 @@
+Namespace _2
+Public Class DateTimeDialog
+
+End Class
+End Namespace
