@@ -198,18 +198,20 @@ Public Class Exif
     End Property
 #End Region
     ''' <summary>
-    ''' Fills the fields from the property items of the file named. It returns True whenever it
-    ''' finishes, and exceptions from opening or decoding the file propagate to the caller. A tag
-    ''' that is absent leaves its field unchanged, so an instance reused for a second file keeps
-    ''' values from the first.
+    ''' Fills the fields from the property items of the file named, opened from its path. It
+    ''' returns True when it finishes, and False when the file cannot be opened or decoded as an
+    ''' image. A tag that is absent leaves its field unchanged, so an instance reused for a second
+    ''' file keeps values from the first.
     ''' </summary>
     Public Function CreateExif(ByVal fileName As String) As Boolean
         Dim ret As Boolean = False
 
-        Dim iFileStream As New System.IO.FileStream(fileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-        ' Image.FromStream needs its stream open for as long as the Image is used. The two False
-        ' arguments turn off embedded colour management and full image-data validation.
-        Dim iReadImage As Image = Image.FromStream(iFileStream, False, False)
+        Dim iReadImage As Image
+        Try
+            iReadImage = Image.FromFile(fileName)
+        Catch ex As Exception
+            Return ret
+        End Try
 
         ' Width and height come from the decoded image, not from Exif tags, so files with no
         ' metadata still get a size.
@@ -313,10 +315,7 @@ Public Class Exif
             End Select
         Next
 
-        ' The image is disposed before its stream is closed, because the image reads from that
-        ' stream.
         iReadImage.Dispose()
-        iFileStream.Close()
 
         Return True
     End Function

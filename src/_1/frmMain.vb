@@ -171,7 +171,7 @@ Public Class frmMain
             If Directory.Exists(args(i)) Then
                 ' Folders are searched recursively and added right away. Loose files are gathered
                 ' and added after the loop, so the last selection comes from them.
-                Dim dirFiles() As String = Directory.GetFiles(args(i) + "\", "*.*", System.IO.SearchOption.AllDirectories)
+                Dim dirFiles() As String = Directory.GetFiles(args(i) + Path.DirectorySeparatorChar, "*.*", System.IO.SearchOption.AllDirectories)
                 addList(dirFiles)
             End If
         Next i
@@ -190,7 +190,7 @@ Public Class frmMain
         If Me.FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
             Dim fileNames() As String
             '指定したフォルダ内のファイル名を取得する（サブフォルダも検索する）
-            fileNames = Directory.GetFiles(Me.FolderBrowserDialog1.SelectedPath + "\", "*.*", System.IO.SearchOption.AllDirectories)
+            fileNames = Directory.GetFiles(Me.FolderBrowserDialog1.SelectedPath + Path.DirectorySeparatorChar, "*.*", System.IO.SearchOption.AllDirectories)
             addList(fileNames)
         End If
     End Sub
@@ -370,7 +370,7 @@ Public Class frmMain
                 j = j + 1
             End If
             If Directory.Exists(listInput(i)) Then
-                Dim dirFiles() As String = Directory.GetFiles(listInput(i) + "\", "*.*", System.IO.SearchOption.AllDirectories)
+                Dim dirFiles() As String = Directory.GetFiles(listInput(i) + Path.DirectorySeparatorChar, "*.*", System.IO.SearchOption.AllDirectories)
                 addList(dirFiles)
             End If
         Next i

@@ -63,7 +63,7 @@ Public Class exifTool
     Public Function createThumbnailImage(fileName As String, ByRef img As Bitmap) As Boolean
         Dim ret As Boolean = False
         Dim outname As String = "_temp.jpeg"
-        Dim temp_filename As String = Path.GetDirectoryName(fileName) & "\" & Path.GetFileNameWithoutExtension(fileName) & outname
+        Dim temp_filename As String = Path.GetDirectoryName(fileName) & Path.DirectorySeparatorChar & Path.GetFileNameWithoutExtension(fileName) & outname
         If File.Exists(temp_filename) Then File.Delete(temp_filename)
 
         Dim result As String = cmdExcute("-b -ThumbnailImage -w " & outname & " " & """" & fileName & """")

@@ -342,7 +342,7 @@ Public Class frmMain
             If Directory.Exists(args(i)) Then
                 ' "*.*" with AllDirectories passes every file in the tree to addList, where the
                 ' readers decide which files are kept.
-                Dim files() As String = Directory.GetFiles(args(i) + "\", "*.*", SearchOption.AllDirectories)
+                Dim files() As String = Directory.GetFiles(args(i) + Path.DirectorySeparatorChar, "*.*", SearchOption.AllDirectories)
                 addList(files)
             End If
         Next
@@ -368,7 +368,7 @@ Public Class frmMain
         If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
             Dim files() As String
             lockControl()
-            files = Directory.GetFiles(FolderBrowserDialog1.SelectedPath + "\", "*.*", SearchOption.AllDirectories)
+            files = Directory.GetFiles(FolderBrowserDialog1.SelectedPath + Path.DirectorySeparatorChar, "*.*", SearchOption.AllDirectories)
             addList(files)
             unlockControl()
         End If
@@ -642,7 +642,7 @@ Public Class frmMain
                 Dx += 1
             End If
             If Directory.Exists(files(i)) Then
-                Dim fls() As String = Directory.GetFiles(files(i) + "\", "*.*", SearchOption.AllDirectories)
+                Dim fls() As String = Directory.GetFiles(files(i) + Path.DirectorySeparatorChar, "*.*", SearchOption.AllDirectories)
                 addList(fls)
             End If
         Next
@@ -936,7 +936,7 @@ Public Class frmMain
                 ' 2020-05-01_103000.jpg. For files the Exif class can read, that time is first
                 ' written into tag 36867.
                 newFilename = dtOriginal.ToString("yyyy-MM-dd_HHmmss")
-                pathname = Path.GetDirectoryName(filename) + "\"
+                pathname = Path.GetDirectoryName(filename) + Path.DirectorySeparatorChar
                 newFilename = pathname + newFilename + Path.GetExtension(filename)
                 ' While a name is taken, the time moves on one second at a time:
                 ' 2020-05-01_103000, then 2020-05-01_103001.
