@@ -695,7 +695,13 @@ Public Class frmMain
     Private Sub changeCreateTimeToExif()
         ' The embedded exif.jpg supplies a set of property items to copy into files without EXIF.
         ' If it has none, the method does nothing, not even the prompt.
-        Dim bmp As New Bitmap(Me.GetType, "exif.jpg")
+        ' libgdiplus reads property items only from an image opened from a path, so the embedded
+        ' exif.jpg is copied to a temporary file and opened from there.
+        Dim tempExif As String = Path.GetTempFileName()
+        Using rs As Stream = Me.GetType.Assembly.GetManifestResourceStream(Me.GetType, "exif.jpg"), fs As FileStream = File.Create(tempExif)
+            rs.CopyTo(fs)
+        End Using
+        Dim bmp As New Bitmap(tempExif)
         Dim pis() As System.Drawing.Imaging.PropertyItem
         Dim i As Integer
 
@@ -795,6 +801,7 @@ Public Class frmMain
         End If
 
         bmp.Dispose()
+        File.Delete(tempExif)
 
     End Sub
 
