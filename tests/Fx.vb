@@ -57,6 +57,11 @@ Module Fx
         m.Invoke(ctl, New Object() {e})
     End Sub
 
+    ''' <summary>ファイルやフォルダを一覧にドロップする</summary>
+    Sub Drop(f As _2.frmMain, ParamArray paths As String())
+        Raise(f.ListView1, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, paths), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None))
+    End Sub
+
     Function Rows(lv As ListView) As String()
         Return lv.Items.Cast(Of ListViewItem).Select(
             Function(it) String.Join("|", it.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))).ToArray()

@@ -51,7 +51,7 @@ Public Class ListTests
         Dim dir As String = NewDir()
         Dim files As String() = {Copy(dir, "photo.jpg", "a.jpg"), Copy(dir, "photo.jpg", "b.jpg"), Copy(dir, "photo.jpg", "c.jpg")}
         Using f As _2.frmMain = OpenMain()
-            Raise(f.ListView1, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, files), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None))
+            Drop(f, files)
             f.ListView1.Items(0).Selected = True
             f.btnClearItem.PerformClick()
             Assert.Equal({"b.jpg", "c.jpg"}, f.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
@@ -69,7 +69,7 @@ Public Class ListTests
         Dim file1 As String = Copy(NewDir(), "photo.jpg")
         Dim shot As New DateTime(2020, 5, 1, 10, 0, 0)
         Using f As _2.frmMain = OpenMain()
-            Raise(f.ListView1, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, {file1}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None))
+            Drop(f, file1)
             f.TextBox1.Text = "01:00:00"
             f.ListView1.Items(0).Selected = False
             f.ListView1.Items(0).Selected = True
@@ -91,7 +91,7 @@ Public Class ListTests
         Dim file1 As String = Copy(NewDir(), "photo.jpg")
         Dim shot As New DateTime(2020, 5, 1, 10, 0, 0)
         Using f As _2.frmMain = OpenMain()
-            Raise(f.ListView1, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, {file1}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None))
+            Drop(f, file1)
             f.DateTimePicker2.Value = shot.AddDays(1).AddHours(2)
             Assert.Equal("1.02:00:00", f.TextBox1.Text)
 
