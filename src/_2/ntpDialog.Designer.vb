@@ -37,6 +37,7 @@ Partial Class ntpDialog
         '
         'Label1
         '
+        Me.Label1.AutoSize = True
         Me.Label1.Location = New System.Drawing.Point(12, 15)
         Me.Label1.Name = "Label1"
         Me.Label1.Size = New System.Drawing.Size(110, 12)
@@ -62,6 +63,7 @@ Partial Class ntpDialog
         '
         'Label2
         '
+        Me.Label2.AutoSize = True
         Me.Label2.Location = New System.Drawing.Point(12, 45)
         Me.Label2.Name = "Label2"
         Me.Label2.Size = New System.Drawing.Size(110, 12)
@@ -77,6 +79,7 @@ Partial Class ntpDialog
         '
         'Label3
         '
+        Me.Label3.AutoSize = True
         Me.Label3.Location = New System.Drawing.Point(12, 87)
         Me.Label3.Name = "Label3"
         Me.Label3.Size = New System.Drawing.Size(110, 12)
@@ -85,6 +88,7 @@ Partial Class ntpDialog
         '
         'labelPcTime
         '
+        Me.labelPcTime.AutoSize = True
         Me.labelPcTime.Location = New System.Drawing.Point(128, 87)
         Me.labelPcTime.Name = "labelPcTime"
         Me.labelPcTime.Size = New System.Drawing.Size(241, 12)
@@ -92,6 +96,7 @@ Partial Class ntpDialog
         '
         'Label4
         '
+        Me.Label4.AutoSize = True
         Me.Label4.Location = New System.Drawing.Point(12, 111)
         Me.Label4.Name = "Label4"
         Me.Label4.Size = New System.Drawing.Size(110, 12)
@@ -100,6 +105,7 @@ Partial Class ntpDialog
         '
         'labelDiff
         '
+        Me.labelDiff.AutoSize = True
         Me.labelDiff.Location = New System.Drawing.Point(128, 111)
         Me.labelDiff.Name = "labelDiff"
         Me.labelDiff.Size = New System.Drawing.Size(241, 12)
