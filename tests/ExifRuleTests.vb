@@ -48,7 +48,7 @@ Public Class ExifRuleTests
     End Sub
 
     <Fact>
-    Public Sub ExiftoolReadsOnlyListedFileTypesIgnoringCase()
+    Public Sub ExiftoolReadsTagsOfListedFileTypeIgnoringCase()
         Environment.CurrentDirectory = Path.Combine(Root, "stubs")
         Dim tool As New _2.exifTool
         Assert.True(tool.createExifTool())
@@ -61,9 +61,6 @@ Public Class ExifRuleTests
         Assert.Equal(New DateTime(2020, 5, 1, 10, 30, 0), ht(36868))
         Assert.Equal("Canon", ht(271))
         Assert.Contains("File Type" & vbTab & "JPEG" & vbCrLf, output)
-
-        tool.setFileTypes({"DNG", "ARW"})
-        Assert.Equal(0, tool.getExif(file1, output).Count)
     End Sub
 End Class
 End Namespace

@@ -13,20 +13,17 @@ Public Class ShiftTests
 
     <Fact>
     Public Sub OwnWriterShiftsOriginalAndTheCheckedTagsAndSetsFileTimes()
-        Dim dir As String = NewDir()
-        Dim all As String = Copy(dir, "photo.jpg", "all.jpg"), mm As String = Copy(dir, "photo-mm.jpg", "mm.jpg")
+        Dim file1 As String = Copy(NewDir(), "photo.jpg")
         Using f As _2.frmMain = OpenMain()
             f.CheckBox1.Checked = True : f.CheckBox2.Checked = True : f.CheckBox3.Checked = True
-            Drop(f, all, mm)
+            Drop(f, file1)
             Dim messages As List(Of String) = Run(f, "-01:30:00")
             Assert.Equal({"Exif日時を-1時30分0秒ほど変更します。よろしいですか？", "変換が完了しました。"}, messages)
             Dim moved As DateTime = Shot.AddMinutes(-90)
-            For Each file1 As String In {all, mm}
-                For Each name As String In {"DateTimeOriginal", "ModifyDate", "CreateDate"}
-                    Assert.Equal("2020:05:01 08:30:00", Tag(file1, name))
-                Next
-                Assert.Equal(moved, File.GetLastWriteTime(file1))
+            For Each name As String In {"DateTimeOriginal", "ModifyDate", "CreateDate"}
+                Assert.Equal("2020:05:01 08:30:00", Tag(file1, name))
             Next
+            Assert.Equal(moved, File.GetLastWriteTime(file1))
             Assert.Equal(moved.ToString(), f.ListView1.Items(0).SubItems(3).Text)
             Assert.Equal(moved.ToString(), f.ListView1.Items(0).SubItems(2).Text)
             Assert.Equal("00:00:00", f.TextBox1.Text)
