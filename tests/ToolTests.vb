@@ -145,13 +145,13 @@ Public Class ToolTests
             Using a As New Answer(Sub(d)
                                       Dim m As _2.MultiInputBox = d
                                       Assert.StartsWith("jpeg" & vbCrLf & "jpg", m.textExtension.Text)
-                                      m.textExtension.Text = "DNG" & vbCrLf & "ARW"
+                                      m.textExtension.Text = "DNG" & vbCrLf & "ARW" & Environment.NewLine & "png"
                                       m.btnOk.PerformClick()
                                   End Sub)
                 f.ToolStripButton6.PerformClick()
             End Using
             Try
-                Assert.Equal({"DNG", "ARW"}, Registry.GetValue("HKEY_CURRENT_USER\" & _2.frmMain.gREGKEY, "extension", Nothing))
+                Assert.Equal({"DNG", "ARW", "png"}, Registry.GetValue("HKEY_CURRENT_USER\" & _2.frmMain.gREGKEY, "extension", Nothing))
                 Listed(f, "exifonly.jpg")
                 Assert.Equal(0, f.ListView1.Items.Count)
             Finally

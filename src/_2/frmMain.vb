@@ -1006,9 +1006,9 @@ Public Class frmMain
         frm.textExtension.Select(frm.textExtension.Text.Length, 0)
 
         If frm.ShowDialog(Me) = DialogResult.OK Then
-            ' Lines are split on CR and stray CR/LF is removed. Blank lines stay as empty entries,
-            ' so "jpg\r\nDNG\r\n" becomes {"jpg", "DNG", ""}.
-            Dim newExts() As String = frm.textExtension.Text.Split(ControlChars.Cr)
+            ' Lines are split on LF and stray CR/LF is removed. Blank lines stay as empty entries,
+            ' so "jpg\r\nDNG\n" becomes {"jpg", "DNG", ""}.
+            Dim newExts() As String = frm.textExtension.Text.Split(ControlChars.Lf)
             Dim crlfChars() As Char = {ControlChars.Cr, ControlChars.Lf}
             For i As Integer = 0 To newExts.Length - 1
                 newExts(i) = crlfChars.Aggregate(newExts(i), Function(s, c) s.Replace(c.ToString(), ""))
