@@ -103,7 +103,12 @@ Public Class Exif
 
                 ' Shows the exposure as a reciprocal: 0.004 s gives 1/250. An exposure of 0 makes
                 ' the Decimal division throw, and the Catch turns that into an empty string.
-                ret = String.Format("1/{0}", Math.Round(1 / Me._ExposureTime))
+                ' One second or longer is shown in seconds: 2 s gives 2.
+                If Me._ExposureTime >= 1 Then
+                    ret = Me._ExposureTime.ToString()
+                Else
+                    ret = String.Format("1/{0}", Math.Round(1 / Me._ExposureTime))
+                End If
 
 
             Catch ex As Exception
@@ -271,17 +276,16 @@ Public Class Exif
                     ' Only the first 16-bit count is read, even when the tag holds several values.
                     Me._ISOSpeedRatings = BitConverter.ToUInt16(p.Value, 0)
                 Case 36867
-                    ' ParseExact throws FormatException on any value not in the Exif date layout,
-                    ' such as a blank date. That exception is not caught here and ends CreateExif
-                    ' without a result.
-                    Dim iDateTimeOriginal As DateTime = DateTime.ParseExact(toStrings(p.Value), "yyyy:MM:dd HH:mm:ss", Nothing)
-                    Me._DateTimeOriginal = iDateTimeOriginal
+                    ' A value not in the Exif date layout, such as a blank date, leaves the field
+                    ' unchanged, as an absent tag does.
+                    Dim iDateTimeOriginal As DateTime
+                    If DateTime.TryParseExact(toStrings(p.Value), "yyyy:MM:dd HH:mm:ss", Nothing, Globalization.DateTimeStyles.None, iDateTimeOriginal) Then Me._DateTimeOriginal = iDateTimeOriginal
                 Case 36868
-                    Dim iDateTimeDigitized As DateTime = DateTime.ParseExact(toStrings(p.Value), "yyyy:MM:dd HH:mm:ss", Nothing)
-                    Me._DateTimeDigitized = iDateTimeDigitized
+                    Dim iDateTimeDigitized As DateTime
+                    If DateTime.TryParseExact(toStrings(p.Value), "yyyy:MM:dd HH:mm:ss", Nothing, Globalization.DateTimeStyles.None, iDateTimeDigitized) Then Me._DateTimeDigitized = iDateTimeDigitized
                 Case 306
-                    Dim iDateTimeEdit As DateTime = DateTime.ParseExact(toStrings(p.Value), "yyyy:MM:dd HH:mm:ss", Nothing)
-                    Me._DateTimeEdit = iDateTimeEdit
+                    Dim iDateTimeEdit As DateTime
+                    If DateTime.TryParseExact(toStrings(p.Value), "yyyy:MM:dd HH:mm:ss", Nothing, Globalization.DateTimeStyles.None, iDateTimeEdit) Then Me._DateTimeEdit = iDateTimeEdit
                 Case 37380
                     Try
                         ' This rational is signed, so both halves are read as Int32: -2/3 gives

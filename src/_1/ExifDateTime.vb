@@ -19,12 +19,12 @@ Module ExifDateTime
         Try
 
             '画像ファイルをバイト配列に格納
-            Dim fs As New FileStream(fileName, FileMode.Open, FileAccess.Read)
             Dim buf() As Byte
-            buf = New Byte(fs.Length - 1) {}
-            Dim countReadByte As Integer = fs.Read(buf, 0, fs.Length)
+            Using fs As New FileStream(fileName, FileMode.Open, FileAccess.Read)
+                buf = New Byte(fs.Length - 1) {}
+                Dim countReadByte As Integer = fs.Read(buf, 0, fs.Length)
+            End Using
             p = 0
-            fs.Close()
 
             '不正なファイルのチェック(1)
             'ファイルフォーマットのチェック(JPEGならヘッダの最初の2バイトは[FF]と[D8])　
@@ -82,7 +82,8 @@ Module ExifDateTime
 
             Dim rc As Boolean = funcExif(buf, p, TiffHeader, offsetIfd, endian, fileName, DT, chgTag)
             If rc = False Then
-                rc = funcExif(buf, p, TiffHeader, offsetIfd, endian, fileName, DT, chgTag)
+                '次のIFDが無ければ(オフセット0)探さない
+                If offsetIfd <> 0 Then rc = funcExif(buf, p, TiffHeader, offsetIfd, endian, fileName, DT, chgTag)
 
                 If rc = False Then Return False Else Return True
             Else
@@ -160,7 +161,7 @@ Module ExifDateTime
         Loop
         '次に解析すべきフィールドが見つからなかった場合は、FollowingOffsetへポインタを
         '移動して次のIFD(次に続くフィールドがあるかどうか)の先頭位置を調べる。
-        If i = fieldNum Then offsetIfd = Byte2ToInt(buf, p, IsBigEndian)
+        If i = fieldNum Then offsetIfd = Byte4ToInt(buf, p, IsBigEndian)
         If offsetIfd = 0 Then Return False
     End Function
 
@@ -301,9 +302,9 @@ Module ExifDateTime
     ''' <remarks></remarks>
     Private Function writeBuf(ByRef buf() As Byte, ByVal filename As String) As Boolean
         Try
-            Dim fs As New FileStream(filename, FileMode.Open, FileAccess.Write)
-            fs.Write(buf, 0, buf.Length)
-            fs.Close()
+            Using fs As New FileStream(filename, FileMode.Open, FileAccess.Write)
+                fs.Write(buf, 0, buf.Length)
+            End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message, "writeBuf関数でエラー")
             Return False

@@ -171,8 +171,14 @@ Public Class frmMain
             If Directory.Exists(args(i)) Then
                 ' Folders are searched recursively and added right away. Loose files are gathered
                 ' and added after the loop, so the last selection comes from them.
-                Dim dirFiles() As String = Directory.GetFiles(args(i) + Path.DirectorySeparatorChar, "*.*", System.IO.SearchOption.AllDirectories)
-                addList(dirFiles)
+                ' A folder that cannot be read, or holds a subfolder that cannot, is reported and
+                ' skipped.
+                Try
+                    Dim dirFiles() As String = Directory.GetFiles(args(i) + Path.DirectorySeparatorChar, "*.*", System.IO.SearchOption.AllDirectories)
+                    addList(dirFiles)
+                Catch ex As Exception
+                    MessageBox.Show(ex.Message)
+                End Try
             End If
         Next i
         Try
@@ -190,8 +196,12 @@ Public Class frmMain
         If Me.FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
             Dim fileNames() As String
             '指定したフォルダ内のファイル名を取得する（サブフォルダも検索する）
-            fileNames = Directory.GetFiles(Me.FolderBrowserDialog1.SelectedPath + Path.DirectorySeparatorChar, "*.*", System.IO.SearchOption.AllDirectories)
-            addList(fileNames)
+            Try
+                fileNames = Directory.GetFiles(Me.FolderBrowserDialog1.SelectedPath + Path.DirectorySeparatorChar, "*.*", System.IO.SearchOption.AllDirectories)
+                addList(fileNames)
+            Catch ex As Exception
+                MessageBox.Show(ex.Message)
+            End Try
         End If
     End Sub
     'ファイルから追加ボタンがクリックされたとき
@@ -222,7 +232,11 @@ Public Class frmMain
         ' list, not just the selected one.
         If ListView1.SelectedItems.Count > 0 Then
             'Exif変更する時間差を取得
-            Dim ts As TimeSpan = TimeSpan.Parse(Me.TextBox1.Text)
+            Dim ts As TimeSpan
+            If Not TimeSpan.TryParse(Me.TextBox1.Text, ts) Then
+                MessageBox.Show("時差が正しくありません。")
+                Return
+            End If
             Dim str As String
             str = TimeSpanToStr(ts)
             If MessageBox.Show("Exif日時を" & str & "ほど変更します。" & _
@@ -292,9 +306,13 @@ Public Class frmMain
                     item.SubItems(4).Text = exi.DateTimeEdit.ToString()
                     item.SubItems(5).Text = exi.DateTimeDigitized.ToString()
                     ' Label4 is set before the picker because the picker's ValueChanged handler
-                    ' computes the offset against Label4.
+                    ' computes the offset against Label4. A date outside the picker's range, such as
+                    ' that of a file with no original date or one deleted meanwhile, is skipped.
                     Me.Label4.Text = exi.DateTimeOriginal.ToString("yyyy年MM月dd日 HH時mm分ss秒")
-                    Me.DateTimePicker2.Value = exi.DateTimeOriginal
+                    Try
+                        Me.DateTimePicker2.Value = exi.DateTimeOriginal
+                    Catch ex As Exception
+                    End Try
                     Me.TextBox1.Text = "00:00:00"
                     dispExif(exi, fileName)
                     n1 = n1 + 1
@@ -370,8 +388,12 @@ Public Class frmMain
                 j = j + 1
             End If
             If Directory.Exists(listInput(i)) Then
-                Dim dirFiles() As String = Directory.GetFiles(listInput(i) + Path.DirectorySeparatorChar, "*.*", System.IO.SearchOption.AllDirectories)
-                addList(dirFiles)
+                Try
+                    Dim dirFiles() As String = Directory.GetFiles(listInput(i) + Path.DirectorySeparatorChar, "*.*", System.IO.SearchOption.AllDirectories)
+                    addList(dirFiles)
+                Catch ex As Exception
+                    MessageBox.Show(ex.Message)
+                End Try
             End If
         Next i
         Try
@@ -463,12 +485,11 @@ Public Class frmMain
 
 #Region "画像を読み込む"
     Private Function CreateImage(ByVal filename As String) As Image
-        ' The file is opened with read access only, and the stream is closed before the image is
-        ' returned.
-        Dim fs As FileStream = New FileStream(filename, FileMode.Open, FileAccess.Read)
-        Dim img As Image = Image.FromStream(fs)
-        fs.Close()
-        Return img
+        ' The file is opened with read access only. The image is copied into a new Bitmap, which
+        ' does not need the stream, and the stream is closed before the image is returned.
+        Using fs As FileStream = New FileStream(filename, FileMode.Open, FileAccess.Read), img As Image = Image.FromStream(fs)
+            Return New Bitmap(img)
+        End Using
     End Function
 #End Region
 

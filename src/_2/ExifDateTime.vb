@@ -10,11 +10,13 @@ Module ExifDateTime
         Try
 
             'Open the JPEG file
-            Dim app1_fs = New FileStream(fileName, FileMode.Open, FileAccess.Read)
-            'Read file into buffer (byte array)
-            Dim buf(app1_fs.Length - 1) As Byte
+            Dim buf() As Byte
+            Using app1_fs = New FileStream(fileName, FileMode.Open, FileAccess.Read)
+                'Read file into buffer (byte array)
+                ReDim buf(app1_fs.Length - 1)
 
-            app1_fs.Read(buf, 0, app1_fs.Length)
+                app1_fs.Read(buf, 0, app1_fs.Length)
+            End Using
 
             Dim ptr As Integer  'byte array pointer
 
@@ -22,8 +24,6 @@ Module ExifDateTime
             Dim TiffHeader As Integer
 
             ptr = 0
-
-            app1_fs.Close()
 
             ' JPEGの先頭2バイト（マーカー種別部）を調べる
             If (buf(0) <> &HFF) Or (buf(1) <> &HD8) Then
@@ -78,7 +78,8 @@ Module ExifDateTime
             'この数値は8固定だけどね。
             Dim offsetIfd As UInt32 = Byte4ToInt(buf, ptr + 4, bEndian)
             If funcExif(buf, ptr, TiffHeader, offsetIfd, bEndian, fileName, DT, chgTag) = False Then
-                If funcExif(buf, ptr, TiffHeader, offsetIfd, bEndian, fileName, DT, chgTag) = False Then
+                '次のIFDが無ければ(オフセット0)探さない
+                If offsetIfd = 0 OrElse funcExif(buf, ptr, TiffHeader, offsetIfd, bEndian, fileName, DT, chgTag) = False Then
                     Return (False)
                 Else
                     SaveExifByDateTime = True
@@ -140,7 +141,7 @@ Module ExifDateTime
             '最後までoffsetIfdが見つからなかった場合でも、次のIFDへのポインタを読み込む。
             'もし、ポンタが指定されている場合は、次のIFDのオフセットが入っている。
             '次のIFDへのポインタが無ければオフセットが0。
-            offsetIfd = Byte2ToInt(buf, p, IsBigEndian)
+            offsetIfd = Byte4ToInt(buf, p, IsBigEndian)
         End If
 
         funcExif = (False)
@@ -228,9 +229,9 @@ Module ExifDateTime
     Private Function writeBuf(ByRef buf As Byte(), filename As String) As Boolean
         Try
             'Overwrite to the JPEG file
-            Dim app1_fs = New FileStream(filename, FileMode.Open, FileAccess.Write)
-            app1_fs.Write(buf, 0, buf.Length)
-            app1_fs.Close()
+            Using app1_fs = New FileStream(filename, FileMode.Open, FileAccess.Write)
+                app1_fs.Write(buf, 0, buf.Length)
+            End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message, "writeBuf関数でエラー")
             Return (False)

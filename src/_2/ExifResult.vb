@@ -20,7 +20,8 @@ Public Class ExifResult
     End Sub
 
     Private Sub コピーToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles コピーToolStripMenuItem.Click
-        Clipboard.SetText(TextBox1.SelectedText)
+        '選択が無いときは何もしない(空の文字列はクリップボードに入れられない)
+        If TextBox1.SelectedText <> "" Then Clipboard.SetText(TextBox1.SelectedText)
     End Sub
 
     Private Sub 全てコピーToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 全てコピーToolStripMenuItem.Click
@@ -30,11 +31,11 @@ Public Class ExifResult
     Private Sub 保存ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 保存ToolStripMenuItem.Click
         If SaveFileDialog1.ShowDialog() = DialogResult.OK Then
             'StreamWriterインスタンスを生成
-            Dim sw As New StreamWriter(SaveFileDialog1.FileName, False, System.Text.Encoding.GetEncoding("shift_jis"))
-            'writeメソッドを使って書き込む。
-            sw.Write(TextBox1.Text)
-            'オブジェクトを閉じる
-            sw.Close()
+            Using sw As New StreamWriter(SaveFileDialog1.FileName, False, System.Text.Encoding.GetEncoding("shift_jis"))
+                'writeメソッドを使って書き込む。
+                sw.Write(TextBox1.Text)
+                'オブジェクトを閉じる
+            End Using
         End If
     End Sub
 End Class

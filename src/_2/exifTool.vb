@@ -47,7 +47,9 @@ Public Class exifTool
                     Select Case tag
                         Case 36867, 36868, 306
                             '撮影日時、作成（更新？）日時
-                            tag_val_htb(tag) = DateTime.ParseExact(arr(2), "yyyy:MM:dd HH:mm:ss", Nothing)
+                            '日時として読めない値(0000:00:00 00:00:00など)は飛ばして続ける
+                            Dim dt As DateTime
+                            If DateTime.TryParseExact(arr(2), "yyyy:MM:dd HH:mm:ss", Nothing, Globalization.DateTimeStyles.None, dt) Then tag_val_htb(tag) = dt
                         Case Else
                             tag_val_htb(tag) = arr(2)
                     End Select
@@ -92,10 +94,9 @@ Public Class exifTool
     End Function
 
     Private Function CreateBitmap(filename As String) As Bitmap
-        Dim fs As New FileStream(filename, FileMode.Open, FileAccess.Read)
-        Dim bmp As New Bitmap(Image.FromStream(fs))
-        fs.Close()
-        Return bmp
+        Using fs As New FileStream(filename, FileMode.Open, FileAccess.Read), img As Image = Image.FromStream(fs)
+            Return New Bitmap(img)
+        End Using
     End Function
 
     Private Function CreateImage(filename As String) As Image

@@ -198,15 +198,14 @@ Public Class frmMain
     End Function
 
     Private Function CreateImage(ByVal filename As String) As Image
-        Dim fs As New System.IO.FileStream( _
+        ' The image is copied into a new Bitmap, which does not need the stream. The stream is
+        ' closed also when the file cannot be decoded.
+        Using fs As New System.IO.FileStream( _
             filename, _
             System.IO.FileMode.Open, _
-            System.IO.FileAccess.Read)
-        Dim img As Image = Image.FromStream(fs)
-
-        fs.Close()
-
-        Return img
+            System.IO.FileAccess.Read), img As Image = Image.FromStream(fs)
+            Return New Bitmap(img)
+        End Using
     End Function
 
     ''' <summary>
@@ -342,8 +341,14 @@ Public Class frmMain
             If Directory.Exists(args(i)) Then
                 ' "*.*" with AllDirectories passes every file in the tree to addList, where the
                 ' readers decide which files are kept.
-                Dim files() As String = Directory.GetFiles(args(i) + Path.DirectorySeparatorChar, "*.*", SearchOption.AllDirectories)
-                addList(files)
+                ' A folder that cannot be read, or holds a subfolder that cannot, is reported and
+                ' skipped.
+                Try
+                    Dim files() As String = Directory.GetFiles(args(i) + Path.DirectorySeparatorChar, "*.*", SearchOption.AllDirectories)
+                    addList(files)
+                Catch ex As Exception
+                    MessageBox.Show(ex.Message)
+                End Try
             End If
         Next
         Try
@@ -368,8 +373,12 @@ Public Class frmMain
         If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
             Dim files() As String
             lockControl()
-            files = Directory.GetFiles(FolderBrowserDialog1.SelectedPath + Path.DirectorySeparatorChar, "*.*", SearchOption.AllDirectories)
-            addList(files)
+            Try
+                files = Directory.GetFiles(FolderBrowserDialog1.SelectedPath + Path.DirectorySeparatorChar, "*.*", SearchOption.AllDirectories)
+                addList(files)
+            Catch ex As Exception
+                MessageBox.Show(ex.Message)
+            End Try
             unlockControl()
         End If
     End Sub
@@ -389,7 +398,11 @@ Public Class frmMain
     Private Sub btnGo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGo.Click
         ' Only a selection is required, but the loop below shifts every row in the list.
         If ListView1.SelectedItems.Count > 0 Then
-            Dim ts As TimeSpan = TimeSpan.Parse(TextBox1.Text)
+            Dim ts As TimeSpan
+            If Not TimeSpan.TryParse(TextBox1.Text, ts) Then
+                MessageBox.Show("時差が正しくありません。")
+                Return
+            End If
             Dim str As String = TimeSpanToStr(ts)
             If MessageBox.Show("Exif日時を" & str & "ほど変更します。よろしいですか？", _
                 "Exif日時変更の実行", _
@@ -642,8 +655,12 @@ Public Class frmMain
                 Dx += 1
             End If
             If Directory.Exists(files(i)) Then
-                Dim fls() As String = Directory.GetFiles(files(i) + Path.DirectorySeparatorChar, "*.*", SearchOption.AllDirectories)
-                addList(fls)
+                Try
+                    Dim fls() As String = Directory.GetFiles(files(i) + Path.DirectorySeparatorChar, "*.*", SearchOption.AllDirectories)
+                    addList(fls)
+                Catch ex As Exception
+                    MessageBox.Show(ex.Message)
+                End Try
             End If
         Next
 
@@ -947,7 +964,8 @@ Public Class frmMain
                 newFilename = pathname + newFilename + Path.GetExtension(filename)
                 ' While a name is taken, the time moves on one second at a time:
                 ' 2020-05-01_103000, then 2020-05-01_103001.
-                While File.Exists(newFilename)
+                ' A file that already has its own name keeps it.
+                While File.Exists(newFilename) AndAlso newFilename <> filename
                     'ファイル名が被っている場合は1秒ずつ増やしていく
                     dtOriginal = dtOriginal + New TimeSpan(0, 0, 0, 1)
                     newFilename = dtOriginal.ToString("yyyy-MM-dd_HHmmss")
