@@ -61,6 +61,12 @@ Public Class ExifRuleTests
         Assert.Equal(New DateTime(2020, 5, 1, 10, 30, 0), ht(36868))
         Assert.Equal("Canon", ht(271))
         Assert.Contains("File Type" & vbTab & "JPEG" & vbCrLf, output)
+
+        ' 読めない日時 (IFD0 の 306) は飛ばし、その後の Exif IFD のタグも読む
+        Retag(file1, "-ModifyDate=""0000:00:00 00:00:00""")
+        ht = tool.getExif(file1, output)
+        Assert.Null(ht(306))
+        Assert.Equal(New DateTime(2020, 5, 1, 10, 0, 0), ht(36867))
     End Sub
 End Class
 End Namespace

@@ -51,15 +51,22 @@ Module Fx
         End Using
     End Function
 
+    ''' <summary>本物の exiftool でタグを書き換える (-n: 値を変換せずに書く)</summary>
+    Sub Retag(file As String, assignments As String)
+        Using p As Process = Process.Start(New ProcessStartInfo("exiftool", "-q -overwrite_original -n " & assignments & " """ & file & """") With {.UseShellExecute = False})
+            p.WaitForExit()
+        End Using
+    End Sub
+
     ''' <summary>コントロールの保護された On... メソッドを呼び、Handles で結ばれた処理を動かす</summary>
     Sub Raise(ctl As Control, method As String, e As EventArgs)
         Dim m As MethodInfo = GetType(Control).GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance)
         m.Invoke(ctl, New Object() {e})
     End Sub
 
-    ''' <summary>ファイルやフォルダを一覧にドロップする</summary>
-    Sub Drop(f As _2.frmMain, ParamArray paths As String())
-        Raise(f.ListView1, "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, paths), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None))
+    ''' <summary>ファイルやフォルダを一覧にドロップする (1.2 と 1.1 のメインフォーム)</summary>
+    Sub Drop(f As Form, ParamArray paths As String())
+        Raise(f.Controls.Find("ListView1", True).First(), "OnDragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, paths), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None))
     End Sub
 
     Function Rows(lv As ListView) As String()

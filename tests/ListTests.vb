@@ -83,6 +83,16 @@ Public Class ListTests
             Assert.Contains("デジタル化日時|" & shot.AddMinutes(30).ToString(), details)
             Assert.Contains("露出時間|1/250", details)
             Assert.Contains("画像入力機器のメーカー名|Canon", details)
+
+            ' 読めない撮影日時 (0000:00:00) の写真も載り、2秒の露出は秒で出る
+            Dim file2 As String = Copy(NewDir(), "photo.jpg")
+            Retag(file2, "-DateTimeOriginal=""0000:00:00 00:00:00"" -ExposureTime=2")
+            f.btnClearList.PerformClick()
+            Drop(f, file2)
+            details = Rows(f.ListView2)
+            Assert.Contains("原画像生成日時|" & Date.MinValue.ToString(), details)
+            Assert.Contains("編集日時|" & shot.AddHours(1).ToString(), details)
+            Assert.Contains("露出時間|2", details)
         End Using
     End Sub
 

@@ -90,9 +90,32 @@ Public Class ShiftTests
         Using f As _2.frmMain = OpenMain()
             Drop(f, file1)
             Assert.Equal("Exif日時を-0時30分0秒ほど変更します。よろしいですか？", Run(f, "-00:30:00", DialogResult.Cancel).Single())
+            Assert.Equal("時差が正しくありません。", Run(f, "abc").Single())
             Assert.Equal("2020:05:01 10:00:00", Tag(file1, "DateTimeOriginal"))
             f.ListView1.SelectedItems(0).Selected = False
             Assert.Equal("基準になるファイルが選択されていません", Run(f, "01:00:00").Single())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Version11RefusesBadOffsetAndFinishesARowWithoutOriginalDate()
+        Dim file1 As String = Copy(NewDir(), "photo.jpg")
+        Retag(file1, "-DateTimeOriginal=")
+        Using f As New _1.frmMain
+            f.Show()
+            Drop(f, file1)
+            f.CheckBox2.Checked = False : f.CheckBox3.Checked = False
+            f.TextBox1.Text = "abc"
+            Using a As New Answer()
+                f.btnGo.PerformClick()
+                Assert.Equal("時差が正しくありません。", a.Messages.Single())
+            End Using
+            f.TextBox1.Text = "01:00:00"
+            Using a As New Answer(Answer.Press(DialogResult.OK), Answer.Press(DialogResult.OK))
+                f.btnGo.PerformClick()
+                Assert.Equal("変換が完了しました。", a.Messages.Last())
+            End Using
+            Assert.True(f.btnGo.Enabled)
         End Using
     End Sub
 End Class

@@ -92,6 +92,15 @@ Public Class ToolTests
             Assert.Equal({"2019-02-03_040506.jpg", "2019-02-03_040507.jpg"}, Directory.GetFiles(dir).Select(Function(p) Path.GetFileName(p)).OrderBy(Function(s) s))
             Assert.Equal({"2019-02-03_040506.jpg", "2019-02-03_040507.jpg"}, f.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
             Assert.Equal("2019:02:03 04:05:06", Tag(f.ListView1.Items(1).Tag, "DateTimeOriginal"))
+
+            ' もう作成日時の名前を持つファイルは、その名前のまま
+            For Each p As String In Directory.GetFiles(dir)
+                File.SetLastWriteTime(p, Made)
+            Next
+            Using a As New Answer(Answer.Press(DialogResult.OK), Answer.Press(DialogResult.OK))
+                f.ToolStripButton4.PerformClick()
+            End Using
+            Assert.Equal({"2019-02-03_040506.jpg", "2019-02-03_040507.jpg"}, Directory.GetFiles(dir).Select(Function(p) Path.GetFileName(p)).OrderBy(Function(s) s))
         End Using
     End Sub
 
@@ -112,12 +121,18 @@ Public Class ToolTests
     Public Sub ExiftoolReportInJapaneseWithItsFourMenuItems()
         Dim saved As String = Path.Combine(NewDir(), "report.txt")
         Dim shown As String = Nothing, selected As String = Nothing, copied As String = Nothing, copiedAll As String = Nothing
+        Dim copyError As Exception = Nothing
         Using f As _2.frmMain = OpenMain()
             Listed(f, "photo.jpg")
             Using a As New Answer(Answer.Press(DialogResult.Yes),
                                   Sub(d)
                                       Dim r As _2.ExifResult = d
                                       shown = r.TextBox1.Text
+                                      Try ' 選択が無いときは何もしない
+                                          r.コピーToolStripMenuItem.PerformClick()
+                                      Catch ex As Exception
+                                          copyError = ex
+                                      End Try
                                       r.すべて選択ToolStripMenuItem.PerformClick()
                                       selected = r.TextBox1.SelectedText
                                       r.TextBox1.Select(0, 10)
@@ -132,6 +147,7 @@ Public Class ToolTests
                 Raise(f.ListView1, "OnKeyDown", New KeyEventArgs(Keys.A))
             End Using
         End Using
+        Assert.Null(copyError)
         Assert.Contains("メーカー" & vbTab & "Canon" & vbCrLf, shown)
         Assert.Equal(shown, selected)
         Assert.Equal(shown.Substring(0, 10), copied)
