@@ -828,17 +828,14 @@ Public Class frmMain
     End Sub
 
     Private Function CreateBitmap(ByVal filename As String) As Bitmap
-        Dim fs As New System.IO.FileStream( _
+        ' The image is copied into a new Bitmap before the stream closes, so the result no longer
+        ' reads from the file that Save later overwrites. The decoded image is released with it.
+        Using fs As New System.IO.FileStream( _
             filename, _
             System.IO.FileMode.Open, _
-            System.IO.FileAccess.Read)
-        ' The image is copied into a new Bitmap before the stream closes, so the result no longer
-        ' reads from the file that Save later overwrites.
-        Dim bmp As Bitmap = New Bitmap(Bitmap.FromStream(fs))
-
-        fs.Close()
-
-        Return bmp
+            System.IO.FileAccess.Read), img As Image = Bitmap.FromStream(fs)
+            Return New Bitmap(img)
+        End Using
     End Function
 
     Private Sub ListView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ListView1.KeyDown
