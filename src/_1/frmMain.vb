@@ -248,51 +248,51 @@ Public Class frmMain
                 ' items. Changing the list would break the For Each over ListView1.Items.
                 lockControl()   'コントロールを操作しないようにロックする
                 ProgressBar1.Maximum = ListView1.Items.Count
-                Dim n1 As Integer = 1
+                Dim i As Integer = 1
                 For Each item As ListViewItem In ListView1.Items
-                    ' n1 runs from 1 to Items.Count, which matches the Maximum set above.
-                    ProgressBar1.Value = n1
+                    ' i runs from 1 to Items.Count, which matches the Maximum set above.
+                    ProgressBar1.Value = i
                     Application.DoEvents()
                     Dim fileName As String
                     fileName = item.Tag
-                    Dim j1, j2 As Date
+                    Dim dtOriginal, dtModify As Date
                     ' Both file times are read before any tag is saved, because the write changes
                     ' the file. When CheckBox1 is off they are put back, so only the tags move.
-                    j1 = IO.File.GetCreationTime(fileName)
-                    j2 = IO.File.GetLastWriteTime(fileName)
+                    dtOriginal = IO.File.GetCreationTime(fileName)
+                    dtModify = IO.File.GetLastWriteTime(fileName)
                     '新しい日時を作成
-                    Dim n As Date
+                    Dim dtOriginalNew As Date
                     ' Every tag gets the same new value, built from the original-shot date shown
                     ' in column 3 plus the offset. The edit and digitized tags are therefore
                     ' overwritten with that value, not shifted from their own dates. Example: a
                     ' shot at 10:00:00 with an offset of -01:30:00 gives 08:30:00 in all three
                     ' tags.
-                    n = Date.Parse(item.SubItems(3).Text) + ts
-                    Dim r As Boolean = False
+                    dtOriginalNew = Date.Parse(item.SubItems(3).Text) + ts
+                    Dim bChange As Boolean = False
                     '原画像の日時を変更する
-                    If ExifDateTime.SaveExifByDateTime(fileName, n, 36867) Then
-                        r = True
+                    If ExifDateTime.SaveExifByDateTime(fileName, dtOriginalNew, 36867) Then
+                        bChange = True
                     End If
                     '編集日時を変更する
                     If CheckBox2.Checked = True Then
-                        If ExifDateTime.SaveExifByDateTime(fileName, n, 306) Then
-                            r = True
+                        If ExifDateTime.SaveExifByDateTime(fileName, dtOriginalNew, 306) Then
+                            bChange = True
                         End If
                     End If
                     'デジタル化日時を変更する
                     If CheckBox3.Checked = True Then
-                        If ExifDateTime.SaveExifByDateTime(fileName, n, 36868) Then
-                            r = True
+                        If ExifDateTime.SaveExifByDateTime(fileName, dtOriginalNew, 36868) Then
+                            bChange = True
                         End If
                     End If
                     'ファイルのタイムスタンプも変更する
-                    If r = True Then
+                    If bChange = True Then
                         If CheckBox1.Checked Then
-                            IO.File.SetCreationTime(fileName, n)
-                            IO.File.SetLastWriteTime(fileName, n)
+                            IO.File.SetCreationTime(fileName, dtOriginalNew)
+                            IO.File.SetLastWriteTime(fileName, dtOriginalNew)
                         Else
-                            IO.File.SetCreationTime(fileName, j1)
-                            IO.File.SetLastWriteTime(fileName, j2)
+                            IO.File.SetCreationTime(fileName, dtOriginal)
+                            IO.File.SetLastWriteTime(fileName, dtModify)
                         End If
                     End If
                     ' The row is refreshed from the file and a fresh Exif read, so it shows what
@@ -315,7 +315,7 @@ Public Class frmMain
                     End Try
                     Me.TextBox1.Text = "00:00:00"
                     dispExif(exi, fileName)
-                    n1 = n1 + 1
+                    i = i + 1
                 Next item
                 MessageBox.Show("変換が完了しました。")
                 unlockControl() 'ロックを解除
@@ -431,7 +431,7 @@ Public Class frmMain
             End Try
         End If
     End Sub
-    Private Sub TextBox1_LostFocus1(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.LostFocus
+    Private Sub TextBox1_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.LostFocus
         Try
             Dim ts As TimeSpan = TimeSpan.Parse(Me.TextBox1.Text)
             Me.DateTimePicker2.Value = DateTime.Parse(Me.Label4.Text) + ts
@@ -450,14 +450,14 @@ Public Class frmMain
                     ' Files whose Exif cannot be read, or that throw, are skipped silently. This
                     ' is how non-image files from a folder scan drop out.
                     If exi.CreateExif(fileName) = True Then
-                        Dim item1 As ListViewItem
-                        item1 = ListView1.Items.Add(New ListViewItem(New String() {IO.Path.GetFileName(fileName), _
+                        Dim item As ListViewItem
+                        item = ListView1.Items.Add(New ListViewItem(New String() {IO.Path.GetFileName(fileName), _
                                 IO.File.GetCreationTime(fileName).ToString, _
                                 IO.File.GetLastWriteTime(fileName).ToString, _
                                     exi.DateTimeOriginal.ToString, _
                                     exi.DateTimeEdit, _
                                     exi.DateTimeDigitized}))
-                        item1.Tag = fileName
+                        item.Tag = fileName
                     End If
                 Catch ex As Exception
                 End Try
@@ -474,11 +474,11 @@ Public Class frmMain
 
     '指定した文字列がリストに含まれるか．
     Private Function chkFileByListView1(ByVal filename As String) As Boolean
-        For Each n As ListViewItem In ListView1.Items
-            If n.Tag = filename Then
+        For Each lvi As ListViewItem In ListView1.Items
+            If lvi.Tag = filename Then
                 Return True
             End If
-        Next n
+        Next lvi
         Return False
     End Function
 #End Region
