@@ -22,7 +22,7 @@ Module ExifDateTime
             Dim buf() As Byte
             Using fs As New FileStream(fileName, FileMode.Open, FileAccess.Read)
                 buf = New Byte(fs.Length - 1) {}
-                Dim countReadByte As Integer = fs.Read(buf, 0, fs.Length)
+                fs.Read(buf, 0, fs.Length)
             End Using
             p = 0
 
@@ -113,7 +113,7 @@ Module ExifDateTime
         Dim fieldNum As Integer
         Dim timeStr As String
         Dim _tagNo As Integer
-        Dim _count As UInteger, intDateSt As UInteger, lenDate As Integer, newLenDate As UInteger
+        Dim _count As UInteger, intDateSt As UInteger, _tagType As Integer, newLenDate As UInteger
 
         '日付情報がありそうなところに飛ばす
         p = TiffHeader + offsetIfd
@@ -126,7 +126,7 @@ Module ExifDateTime
             '全部で12バイトのバイトコードをタグ・タグタイプ・カウント・データを4つに分けて
             '数値に格納する
             _tagNo = Byte2ToInt(buf, p, IsBigEndian)
-            lenDate = Byte2ToInt(buf, p + 2, IsBigEndian)
+            _tagType = Byte2ToInt(buf, p + 2, IsBigEndian)
             _count = Byte4ToInt(buf, p + 4, IsBigEndian)                '必要あり
             intDateSt = Byte4ToInt(buf, p + 8, IsBigEndian)             'orz..orz..　必要あり
 

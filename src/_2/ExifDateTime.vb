@@ -107,13 +107,13 @@ Module ExifDateTime
         'no_formatより前にoffsetIfdを読み込んだ場合は、そこでFalseを返す
         For e = 0 To no_format - 1
 
-            Dim de_data As Integer = Byte2ToInt(buf, p, IsBigEndian)    '--- TAG 16 bits
+            Dim de_tag As Integer = Byte2ToInt(buf, p, IsBigEndian)    '--- TAG 16 bits
             Dim de_type As Integer = Byte2ToInt(buf, p + 2, IsBigEndian)    '--- format 16 bits
             Dim de_num As UInt32 = Byte4ToInt(buf, p + 4, IsBigEndian)   '-- number of components 32 bits
             Dim de_value As UInt32 = Byte4ToInt(buf, p + 8, IsBigEndian) '-- value or offset 32 bits
 
             '-------------------------------------------------- Exif SubIFD
-            If de_data = 34665 Then
+            If de_tag = 34665 Then
                 ' Exif SubIFD has been found. Repeat parsing this IFD.
                 ' Replace offset_ifd with offset_exif_subifd
 
@@ -121,7 +121,7 @@ Module ExifDateTime
                 Exit For
             End If
 
-            If de_data = chgTag Then
+            If de_tag = chgTag Then
                 byteToString(buf, CInt(TiffHeader + de_value), CInt(de_num))
 
                 Dim ss As String = DT.ToString("yyyy:MM:dd HH:mm:ss") + vbNullChar
