@@ -521,7 +521,7 @@ Public Class frmMain
         ' A failure leaves the row as far as it got, with no message.
         Try
             filename = item.Tag
-            item.SubItems(0).Text = Path.GetFileName(filename).ToString
+            item.SubItems(0).Text = Path.GetFileName(filename)
             item.SubItems(1).Text = File.GetCreationTime(filename).ToString
             item.SubItems(2).Text = File.GetLastWriteTime(filename).ToString
 
@@ -700,7 +700,7 @@ Public Class frmMain
         End If
     End Sub
 
-    Private Sub TextBox1_LostFocus1(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.LostFocus
+    Private Sub TextBox1_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.LostFocus
         Try
             Dim ts As TimeSpan = TimeSpan.Parse(TextBox1.Text)
             DateTimePicker2.Value = DateTime.Parse(Label4.Text) + ts
@@ -1024,9 +1024,8 @@ Public Class frmMain
             ' Lines are split on LF and stray CR/LF is removed. Blank lines stay as empty entries,
             ' so "jpg\r\nDNG\n" becomes {"jpg", "DNG", ""}.
             Dim newExts() As String = frm.textExtension.Text.Split(ControlChars.Lf)
-            Dim crlfChars() As Char = {ControlChars.Cr, ControlChars.Lf}
             For i As Integer = 0 To newExts.Length - 1
-                newExts(i) = crlfChars.Aggregate(newExts(i), Function(s, c) s.Replace(c.ToString(), ""))
+                newExts(i) = newExts(i).Replace(vbCr, "").Replace(vbLf, "")
             Next
             ' A String array is stored as a multi-string value, the same form read back at
             ' start-up.
