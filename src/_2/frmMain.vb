@@ -152,7 +152,7 @@ Public Class frmMain
                         item.Tag = filename
                         item.ToolTipText = msg
                     Else
-                        'Visual BasicでExifが取れない時はexiftooで取得
+                        'Visual BasicでExifが取れない時はexiftoolで取得
                         Dim ht As Hashtable = exifToolObj.getExif(filename, exifValue)
                         If ht.Count > 0 Then
                             Dim item As ListViewItem
