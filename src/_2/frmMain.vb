@@ -1021,11 +1021,11 @@ Public Class frmMain
         frm.textExtension.Select(frm.textExtension.Text.Length, 0)
 
         If frm.ShowDialog(Me) = DialogResult.OK Then
-            ' Lines are split on LF and stray CR/LF is removed. Blank lines stay as empty entries,
+            ' Lines are split on LF and stray CR is removed. Blank lines stay as empty entries,
             ' so "jpg\r\nDNG\n" becomes {"jpg", "DNG", ""}.
             Dim newExts() As String = frm.textExtension.Text.Split(ControlChars.Lf)
             For i As Integer = 0 To newExts.Length - 1
-                newExts(i) = newExts(i).Replace(vbCr, "").Replace(vbLf, "")
+                newExts(i) = newExts(i).Replace(vbCr, "")
             Next
             ' A String array is stored as a multi-string value, the same form read back at
             ' start-up.
