@@ -198,8 +198,9 @@ Public Class frmMain
     End Function
 
     Private Function CreateImage(ByVal filename As String) As Image
-        ' The image is copied into a new Bitmap, which does not need the stream. The stream is
-        ' closed also when the file cannot be decoded.
+        ' The image is copied into a new Bitmap, which does not need the stream, so the result no
+        ' longer reads from a file that Save later overwrites. The stream is closed also when the
+        ' file cannot be decoded.
         Using fs As New System.IO.FileStream( _
             filename, _
             System.IO.FileMode.Open, _
@@ -774,7 +775,7 @@ Public Class frmMain
                             End If
                         Else
                             'exifを持っていないので追加
-                            Dim bmp2 As Bitmap = CreateBitmap(filename)
+                            Dim bmp2 As Bitmap = CreateImage(filename)
                             ' pis is shared by every file. The three date items are overwritten
                             ' for each file, while all other template items are copied unchanged.
                             For Each pi As System.Drawing.Imaging.PropertyItem In pis
@@ -826,17 +827,6 @@ Public Class frmMain
         'ファイル日時の日時でexifを書き換え
         changeCreateTimeToExif()
     End Sub
-
-    Private Function CreateBitmap(ByVal filename As String) As Bitmap
-        ' The image is copied into a new Bitmap before the stream closes, so the result no longer
-        ' reads from the file that Save later overwrites. The decoded image is released with it.
-        Using fs As New System.IO.FileStream( _
-            filename, _
-            System.IO.FileMode.Open, _
-            System.IO.FileAccess.Read), img As Image = Bitmap.FromStream(fs)
-            Return New Bitmap(img)
-        End Using
-    End Function
 
     Private Sub ListView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ListView1.KeyDown
         ' Modifier keys are not checked, so Ctrl+C also copies and Ctrl+A also opens the exiftool
